@@ -81,11 +81,11 @@ Public Class dvbtlogger
 
         ' Checked after xmlLoad, so a saved "auto" of True cannot leave upload enabled without the
         ' zip library.
-        If System.IO.File.Exists(Application.StartupPath & "\" & "Ionic.Zip.dll") = False Then
+        If System.IO.File.Exists(Application.StartupPath & "\" & "DotNetZip.dll") = False Then
             Button3.Enabled = False
             CheckBox1.Checked = False
             CheckBox1.Enabled = False
-            logWriter.WriteLog("Ionic.Zip.dll not found.", True)
+            logWriter.WriteLog("DotNetZip.dll not found.", True)
         End If
 
         ' Element 0 is the program path; any argument equal to "-start" starts monitoring at
@@ -918,10 +918,11 @@ Public Class dvbtlogger
     End Sub
 
     ''' <summary>
-    ''' Minimizing moves the window to the tray; clicking the tray icon restores it.
+    ''' Minimizing moves the window to the tray; clicking the tray icon restores it. While the icon
+    ''' shows, a size change is the restore itself (Mono raises one in Show), not a new minimize.
     ''' </summary>
     Private Sub dvbtlogger_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.SizeChanged
-        If Me.WindowState = FormWindowState.Minimized Then
+        If Me.WindowState = FormWindowState.Minimized And NotifyIcon1.Visible = False Then
             Me.Hide()
             NotifyIcon1.Visible = True
         End If
