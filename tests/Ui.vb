@@ -2,6 +2,21 @@ Imports System.Reflection
 Imports System.Threading
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: AssemblyFixture(GetType(UiEnd))>
+
+''' <summary>
+''' After the last test, ends the UI thread, which Mono would otherwise abort at exit. The runner
+''' starts a timer on a pool thread as it returns, and Mono fails an assertion when it shuts down
+''' during that start, so shutdown waits a moment for it.
+''' </summary>
+Public NotInheritable Class UiEnd
+    Implements IDisposable
+
+    Sub Dispose() Implements IDisposable.Dispose
+        Ui.Finish()
+        AddHandler AppDomain.CurrentDomain.ProcessExit, Sub() Thread.Sleep(500)
+    End Sub
+End Class
 
 ''' <summary>
 ''' Runs the program's form on a UI thread of its own and lets the tests act on it there. The
@@ -11,6 +26,7 @@ Friend Module Ui
     Friend ReadOnly Folder As String = Application.StartupPath
     Friend ReadOnly SignalFile As String = Path.Combine(Folder, "signal.txt")
     Private marshal As Control
+    Private ReadOnly thread As Thread
 
     Sub New()
         Environment.SetEnvironmentVariable("DVBT_SIGNAL_FILE", SignalFile)
@@ -18,17 +34,25 @@ Friend Module Ui
         ' The UI thread must not touch this module while its initializer runs.
         Dim ready As New ManualResetEvent(False)
         Dim created As Control = Nothing
-        Dim thread As New Thread(Sub()
-                                     created = New Control()
-                                     created.Handle.ToString()
-                                     ready.Set()
-                                     Application.Run()
-                                 End Sub)
+        thread = New Thread(Sub()
+                              created = New Control()
+                              created.Handle.ToString()
+                              ready.Set()
+                              Application.Run()
+                          End Sub)
         thread.SetApartmentState(ApartmentState.STA)
         thread.IsBackground = True
         thread.Start()
         ready.WaitOne()
         marshal = created
+    End Sub
+
+    Sub Finish()
+        Run(Sub()
+                Global.dvbtlogger.My.MyProject.Forms.dvbtlogger = Nothing
+                Application.ExitThread()
+            End Sub)
+        thread.Join()
     End Sub
 
     Function Run(Of T)(ByVal f As Func(Of T)) As T
