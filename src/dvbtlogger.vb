@@ -28,6 +28,10 @@ Public Class dvbtlogger
     ''' and 8 are channels 2, 3 and 4. timer2next_temp is the position within the current round.
     ''' </summary>
     Dim timer2next, timer2next_temp As Byte
+    ''' <summary>
+    ''' The channel that the tuner was last set to, whose statistics the display polls.
+    ''' </summary>
+    Dim tunedChannel As SByte
 
 
     ''' <summary>
@@ -208,6 +212,7 @@ Public Class dvbtlogger
 
         ' Convert.ToInt32 throws on an empty or non-numeric box.
         If dllModule.SetChannel2(Convert.ToInt32(frq), Convert.ToInt32(band)) Then
+            tunedChannel = channel
             logWriter.WriteLog("Set channel _" & channel.ToString & "_ " & frq & " kHz done.", True)
             Return True
         Else
@@ -325,16 +330,13 @@ Public Class dvbtlogger
     End Sub
 
     ''' <summary>
-    ''' Tunes the given channel, then judges the latest polled statistics against the level
-    ''' threshold and the lock flag. The four branches differ only in which counter, flag and
-    ''' frequency box they use.
+    ''' Judges the channel that the tuner has been on since the last tick by the statistics polled
+    ''' meanwhile, against the level threshold and the lock flag, then tunes the given channel for
+    ''' the next tick. The four branches differ only in which counter, flag and frequency box they
+    ''' use.
     ''' </summary>
-    Private Sub timer2NG(ByVal channel As SByte)
-        If tuneChannel(channel) = False Then
-            Timer1.Stop()
-            Timer2.Stop()
-            Exit Sub
-        End If
+    Private Sub timer2NG(ByVal nextChannel As SByte)
+        Dim channel As SByte = tunedChannel
 
         ' Example: a raw strength of -5000 gives 105000, which is compared with the threshold
         ' (80000 by default).
@@ -502,6 +504,11 @@ Public Class dvbtlogger
                 End If
             End If
 
+        End If
+
+        If tuneChannel(nextChannel) = False Then
+            Timer1.Stop()
+            Timer2.Stop()
         End If
     End Sub
 

@@ -30,6 +30,17 @@ Public Class RuleTests
     End Sub
 
     <Fact>
+    Sub EachChannelIsJudgedByItsOwnSignal()
+        Dim form = Start(Good)
+        Monitor(form, "1", "1000", freq2:="650000")
+        Tick(form, "105000", "Да")
+        Tick(form, "105000", "Да")
+        Tick(form, "0", "Нет")
+        Assert.Equal({"LOSS 650000"}, Rows())
+        Assert.True(Logged(form, "OK _1_ 642000 kHz. Strength: 105000"))
+    End Sub
+
+    <Fact>
     Sub MonthlyFileAndErrorCountZero()
         Dim form = Start(Lost)
         Run(Sub() form.ComboBox2.SelectedIndex = 1)

@@ -104,7 +104,15 @@ Friend Module Ui
     Sub Check(ByVal form As Global.dvbtlogger.dvbtlogger, ByVal signal As String)
         Dim values = signal.Split(" "c)
         File.WriteAllText(SignalFile, signal)
-        Assert.True(WaitFor(Function() form.Label7.Text = (100000 - CInt(values(4))).ToString() And form.Label13.Text = If(values(1) = "1", "Да", "Нет")))
+        Tick(form, (100000 - CInt(values(4))).ToString(), If(values(1) = "1", "Да", "Нет"))
+    End Sub
+
+    ''' <summary>
+    ''' Waits until the display shows the level and lock of the tuned channel, then lets Timer2
+    ''' check once.
+    ''' </summary>
+    Sub Tick(ByVal form As Global.dvbtlogger.dvbtlogger, ByVal level As String, ByVal locked As String)
+        Assert.True(WaitFor(Function() form.Label7.Text = level And form.Label13.Text = locked))
         Raise(form.Timer2, "OnTick", EventArgs.Empty)
     End Sub
 
