@@ -233,7 +233,7 @@ Public Class JobTests
             Dim port = CType(probe.LocalEndpoint, IPEndPoint).Port
             probe.Stop()
             Address = "anonymous@127.0.0.1:" & port & "/"
-            process = Diagnostics.Process.Start("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -w -d " & Folder)
+            process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("/usr/bin/python3", "-m pyftpdlib -i 127.0.0.1 -p " & port & " -w -d " & Folder) With {.UseShellExecute = False, .RedirectStandardError = True})
             Assert.True(WaitFor(Function()
                                     Try
                                         Using New TcpClient("127.0.0.1", port)
