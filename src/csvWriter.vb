@@ -14,8 +14,8 @@ Module csvWriter
         ' choose either a daily or a monthly csv file name
         If dvbtlogger.ComboBox2.SelectedIndex = 0 Then
             ' The daily name follows the current culture's short date format, so it changes with
-            ' locale.
-            csvday = CType(DateTime.Now.Date, String)
+            ' locale; slashes in it would make folders, so they become dots.
+            csvday = CType(DateTime.Now.Date, String).Replace("/", ".")
         Else
             csvday = DateTime.Now.ToString("MM.yyyy")
         End If
@@ -46,20 +46,20 @@ Module csvWriter
     Public Sub WriteUDP(ByVal strComments As String)
         Try
             ' Port 0 lets the system pick any free local port.
-            Dim udpSender As UdpClient = New UdpClient(0)
-            format = "dd.MM.yyyy HH:mm:ss "
-            udpSender.Connect(dvbtlogger.TextBox3.Text, "514")
-            ' ASCII encoding turns non-ASCII characters into question marks.
-            sendbytes = Encoding.ASCII.GetBytes("[dvbtlogger] " & DateTime.Now.ToString(format) & dvbtlogger.TextBox1.Text & " " & strComments)
-            udpSender.Send(sendbytes, sendbytes.Length)
-            ' A value of "0" skips the second collector; otherwise the same client is redirected
-            ' to it.
-            If dvbtlogger.TextBox4.Text <> "0" Then
-                udpSender.Connect(dvbtlogger.TextBox4.Text, "514")
+            Using udpSender As UdpClient = New UdpClient(0)
+                format = "dd.MM.yyyy HH:mm:ss "
+                udpSender.Connect(dvbtlogger.TextBox3.Text, "514")
+                ' ASCII encoding turns non-ASCII characters into question marks.
                 sendbytes = Encoding.ASCII.GetBytes("[dvbtlogger] " & DateTime.Now.ToString(format) & dvbtlogger.TextBox1.Text & " " & strComments)
                 udpSender.Send(sendbytes, sendbytes.Length)
-            End If
-            udpSender.Close()
+                ' A value of "0" skips the second collector; otherwise the same client is redirected
+                ' to it.
+                If dvbtlogger.TextBox4.Text <> "0" Then
+                    udpSender.Connect(dvbtlogger.TextBox4.Text, "514")
+                    sendbytes = Encoding.ASCII.GetBytes("[dvbtlogger] " & DateTime.Now.ToString(format) & dvbtlogger.TextBox1.Text & " " & strComments)
+                    udpSender.Send(sendbytes, sendbytes.Length)
+                End If
+            End Using
         Catch e As SocketException
             Call logWriter.WriteLog("UDP Error: " & e.Message, True)
         End Try

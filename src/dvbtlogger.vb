@@ -304,10 +304,12 @@ Public Class dvbtlogger
             resltWrapper.signallocked = value(0)
             resltWrapper.signalpresent = value(2)
         Else
-            ' On a failed read, strength is forced so the displayed level becomes 200000, the bar
-            ' maximum. The lock and presence flags keep their last values.
-            resltWrapper.pStrength = -100000
+            ' On a failed read, strength is forced so the displayed level becomes 0, the bar
+            ' minimum, and the flags are cleared, so the check counts it as a failure.
+            resltWrapper.pStrength = 100000
             resltWrapper.pQuality = 0
+            resltWrapper.signallocked = 0
+            resltWrapper.signalpresent = 0
         End If
     End Sub
 
@@ -674,8 +676,8 @@ Public Class dvbtlogger
             filename = System.IO.Path.GetFileName(entry)
             Using zip As ZipFile = New ZipFile()
                 zip.AddFile(entry, "")
-                ' The save path is relative, so it resolves against the current directory.
-                zip.Save(TextBox1.Text & "." & filename & ".zip")
+                ' Saved in the program folder, where the upload looks for it.
+                zip.Save(Application.StartupPath & "\" & TextBox1.Text & "." & filename & ".zip")
             End Using
             BackgroundWorker4.ReportProgress(1, "... " & filename & " >>> " & TextBox1.Text & "." & filename & ".zip")
         Next
@@ -692,7 +694,11 @@ Public Class dvbtlogger
             Timer2.Start()
         End If
         Button3.Enabled = True
-        logWriter.WriteLog("Compressing done.", True)
+        If e.Error IsNot Nothing Then
+            logWriter.WriteLog("Compressing failed: " & e.Error.Message, True)
+        Else
+            logWriter.WriteLog("Compressing done.", True)
+        End If
         ' An automatic compress is always followed by an upload; the manual button only zips.
         If button3click = False Then
             sendFTP()
@@ -732,6 +738,7 @@ Public Class dvbtlogger
 
         Catch err As System.Net.WebException
             BackgroundWorker3.ReportProgress(2, "FTP Error: " & err.Message)
+            e.Result = err
         End Try
     End Sub
 
@@ -741,7 +748,11 @@ Public Class dvbtlogger
 
     Private Sub BackgroundWorker3_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker3.RunWorkerCompleted
         Button4.Enabled = True
-        logWriter.WriteLog("Uploading done.", True)
+        If e.Error IsNot Nothing Then
+            logWriter.WriteLog("FTP Error: " & e.Error.Message, True)
+        ElseIf e.Result Is Nothing Then
+            logWriter.WriteLog("Uploading done.", True)
+        End If
     End Sub
 
     ''' <summary>
@@ -843,8 +854,8 @@ Public Class dvbtlogger
 
         xmldoc.AppendChild(xmlelem)
 
-        ' Written relative to the current directory, replacing any existing file of that name.
-        Dim xmltextwriter As New XmlTextWriter(confname, Encoding.UTF8)
+        ' Written in the program folder, where xmlLoad reads it, replacing any existing file.
+        Dim xmltextwriter As New XmlTextWriter(Application.StartupPath & "\" & confname, Encoding.UTF8)
 
 
         xmldoc.WriteTo(xmltextwriter)
@@ -858,66 +869,66 @@ Public Class dvbtlogger
     Private Sub xmlLoad()
         If IO.File.Exists(Application.StartupPath & "\" & "dvbtlogger.conf") Then
             Dim doc As New XmlDocument
-            Dim reader As New XmlTextReader(confname)
-            reader.WhitespaceHandling = WhitespaceHandling.None
-            ' With no resolver, DTDs and external references in the file are not fetched.
-            reader.XmlResolver = Nothing
+            Using reader As New XmlTextReader(Application.StartupPath & "\" & confname)
+                reader.WhitespaceHandling = WhitespaceHandling.None
+                ' With no resolver, DTDs and external references in the file are not fetched.
+                reader.XmlResolver = Nothing
 
-            Do While reader.Read
-                If reader.NodeType = XmlNodeType.Element Then
-                    Select Case reader.Name
-                        Case "freq1"
-                            NumericTextBox1.Text = reader.ReadString
-                        Case "band1"
-                            NumericTextBox2.Text = reader.ReadString
-                        Case "freq2"
-                            NumericTextBox6.Text = reader.ReadString
-                        Case "band2"
-                            NumericTextBox7.Text = reader.ReadString
-                        Case "freq3"
-                            NumericTextBox8.Text = reader.ReadString
-                        Case "band3"
-                            NumericTextBox9.Text = reader.ReadString
-                        Case "freq4"
-                            NumericTextBox10.Text = reader.ReadString
-                        Case "band4"
-                            NumericTextBox11.Text = reader.ReadString
-                        Case "dev"
-                            ' Implicit conversion from text throws if the element is not a number.
-                            Dim devint As Integer = reader.ReadString
-                            ' Keeps the default selection when the saved device index no longer
-                            ' exists.
-                            If ComboBox1.Items.Count >= devint + 1 Then
-                                ComboBox1.SelectedIndex = devint
-                            End If
-                        Case "prefix"
-                            TextBox1.Text = reader.ReadString
-                        Case "ftpaddr"
-                            TextBox2.Text = reader.ReadString
-                        Case "interval"
-                            NumericTextBox3.Text = reader.ReadString
-                        Case "warnlevel"
-                            NumericTextBox4.Text = reader.ReadString
-                        Case "errcount"
-                            NumericTextBox5.Text = reader.ReadString
-                        Case "auto"
-                            CheckBox1.Checked = reader.ReadString
-                        Case "beep"
-                            CheckBox2.Checked = reader.ReadString
-                        Case "syslog"
-                            CheckBox3.Checked = reader.ReadString
-                        Case "syslogaddr"
-                            TextBox3.Text = reader.ReadString
-                        Case "syslogaddr2"
-                            TextBox4.Text = reader.ReadString
-                        Case "day"
-                            ' Must be 0 or 1, the two items of ComboBox2.
-                            ComboBox2.SelectedIndex = reader.ReadString
-                    End Select
-                End If
-            Loop
+                Do While reader.Read
+                    If reader.NodeType = XmlNodeType.Element Then
+                        Select Case reader.Name
+                            Case "freq1"
+                                NumericTextBox1.Text = reader.ReadString
+                            Case "band1"
+                                NumericTextBox2.Text = reader.ReadString
+                            Case "freq2"
+                                NumericTextBox6.Text = reader.ReadString
+                            Case "band2"
+                                NumericTextBox7.Text = reader.ReadString
+                            Case "freq3"
+                                NumericTextBox8.Text = reader.ReadString
+                            Case "band3"
+                                NumericTextBox9.Text = reader.ReadString
+                            Case "freq4"
+                                NumericTextBox10.Text = reader.ReadString
+                            Case "band4"
+                                NumericTextBox11.Text = reader.ReadString
+                            Case "dev"
+                                ' Implicit conversion from text throws if the element is not a number.
+                                Dim devint As Integer = reader.ReadString
+                                ' Keeps the default selection when the saved device index no longer
+                                ' exists.
+                                If ComboBox1.Items.Count >= devint + 1 Then
+                                    ComboBox1.SelectedIndex = devint
+                                End If
+                            Case "prefix"
+                                TextBox1.Text = reader.ReadString
+                            Case "ftpaddr"
+                                TextBox2.Text = reader.ReadString
+                            Case "interval"
+                                NumericTextBox3.Text = reader.ReadString
+                            Case "warnlevel"
+                                NumericTextBox4.Text = reader.ReadString
+                            Case "errcount"
+                                NumericTextBox5.Text = reader.ReadString
+                            Case "auto"
+                                CheckBox1.Checked = reader.ReadString
+                            Case "beep"
+                                CheckBox2.Checked = reader.ReadString
+                            Case "syslog"
+                                CheckBox3.Checked = reader.ReadString
+                            Case "syslogaddr"
+                                TextBox3.Text = reader.ReadString
+                            Case "syslogaddr2"
+                                TextBox4.Text = reader.ReadString
+                            Case "day"
+                                ' Must be 0 or 1, the two items of ComboBox2.
+                                ComboBox2.SelectedIndex = reader.ReadString
+                        End Select
+                    End If
+                Loop
 
-            reader.Close()
+            End Using
             logWriter.WriteLog("dvbtlogger.conf loaded.", True)
         Else
             logWriter.WriteLog("dvbtlogger.conf not found. Using default settings.", True)

@@ -101,8 +101,10 @@ Public Class JobTests
         Dim form = Start()
         File.WriteAllText(Path.Combine(Folder, "a.dvbtlogger.csv"), "a")
         File.WriteAllText(Path.Combine(Folder, "b.dvbtlogger.csv"), "b")
-        Run(Sub() form.Button3.PerformClick())
-        Assert.True(WaitFor(Function() Logged(form, "Compressing done.")))
+        Elsewhere(Sub()
+                      Run(Sub() form.Button3.PerformClick())
+                      Assert.True(WaitFor(Function() Logged(form, "Compressing done.")))
+                  End Sub)
         For Each name In {"a", "b"}
             Using zip = Ionic.Zip.ZipFile.Read(Path.Combine(Folder, "prefix." & name & ".dvbtlogger.csv.zip"))
                 Assert.Equal(name & ".dvbtlogger.csv", zip.Entries.Single().FileName)
@@ -158,6 +160,16 @@ Public Class JobTests
         Assert.True(Logged(form, "dvbtlogger.conf loaded."))
         Assert.Equal({"506000", "7000", "3", "site", "127.0.0.2"}, Run(Function() {form.NumericTextBox1.Text, form.NumericTextBox11.Text, form.NumericTextBox5.Text, form.TextBox1.Text, form.TextBox4.Text}))
         Assert.True(Run(Function() form.CheckBox2.Checked And form.ComboBox2.SelectedIndex = 1 And Not form.CheckBox1.Checked))
+        Elsewhere(Sub()
+                      form = Start(clean:=False)
+                      Assert.Equal("506000", Run(Function() form.NumericTextBox1.Text))
+                      Run(Sub()
+                              form.NumericTextBox1.Text = "514000"
+                              form.Button5.PerformClick()
+                          End Sub)
+                  End Sub)
+        form = Start(clean:=False)
+        Assert.Equal("514000", Run(Function() form.NumericTextBox1.Text))
     End Sub
 
     <Fact>

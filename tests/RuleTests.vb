@@ -41,8 +41,19 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Sub MonthlyFileAndErrorCountZero()
+    Sub DayAndMonthFilesAndErrorCountZero()
         Dim form = Start(Lost)
+        ' The form's calls run in the culture of the test thread that makes them.
+        Dim culture = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("en-US")
+        Try
+            Monitor(form, "1", "1000")
+            Check(form, Lost)
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = culture
+        End Try
+        Assert.Equal({"LOSS 642000"}, Rows())
+        form = Start(Lost)
         Run(Sub() form.ComboBox2.SelectedIndex = 1)
         Monitor(form, "1", "1000")
         Check(form, Lost)
@@ -84,12 +95,14 @@ Public Class RuleTests
     End Sub
 
     <Fact>
-    Sub FailedSignalReadShowsFullLevel()
+    Sub FailedSignalReadCountsAsLoss()
         Dim form = Start()
         Monitor(form, "1", "1000")
-        Assert.True(WaitFor(Function() form.Label7.Text = "105000"))
+        Assert.True(WaitFor(Function() form.Label7.Text = "105000" And form.Label14.Text = "Да"))
         File.Delete(SignalFile)
-        Assert.True(WaitFor(Function() form.Label7.Text = "200000" And form.Label8.Text = "0"))
+        Tick(form, "0", "Нет")
+        Assert.Equal({"0", "Нет"}, Run(Function() {form.Label8.Text, form.Label14.Text}))
+        Assert.Equal({"LOSS 642000"}, Rows())
     End Sub
 
     <Fact>

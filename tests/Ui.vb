@@ -123,6 +123,21 @@ Friend Module Ui
         Return Directory.GetFiles(Folder, "*.dvbtlogger.csv").SelectMany(Function(csv) File.ReadAllLines(csv)).Select(Function(row) row.Substring(18)).ToArray()
     End Function
 
+    ''' <summary>
+    ''' Runs the action with a fresh folder as the current directory, as when the program is started
+    ''' from somewhere else, and removes that folder after.
+    ''' </summary>
+    Sub Elsewhere(ByVal action As Action)
+        Dim other = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())).FullName
+        Directory.SetCurrentDirectory(other)
+        Try
+            action()
+        Finally
+            Directory.SetCurrentDirectory(Folder)
+            Directory.Delete(other, True)
+        End Try
+    End Sub
+
     Function WaitFor(ByVal condition As Func(Of Boolean), Optional ByVal seconds As Integer = 10) As Boolean
         Dim until As DateTime = DateTime.Now.AddSeconds(seconds)
         Do
