@@ -867,8 +867,7 @@ Public Class dvbtlogger
     ''' current values.
     ''' </summary>
     Private Sub xmlLoad()
-        If IO.File.Exists(Application.StartupPath & "\" & "dvbtlogger.conf") Then
-            Dim doc As New XmlDocument
+        If IO.File.Exists(Application.StartupPath & "\" & confname) Then
             Using reader As New XmlTextReader(Application.StartupPath & "\" & confname)
                 reader.WhitespaceHandling = WhitespaceHandling.None
                 ' With no resolver, DTDs and external references in the file are not fetched.
