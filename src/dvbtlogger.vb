@@ -285,7 +285,7 @@ Public Class dvbtlogger
     ''' <summary>
     ''' Filled on BackgroundWorker2's thread and read on the UI thread.
     ''' </summary>
-    Dim resltWrapper As New sign
+    Dim resultWrapper As New sign
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         ' Skips a tick while the previous statistics call is still running, so calls never
@@ -299,32 +299,32 @@ Public Class dvbtlogger
         ' Four elements (0..3), holding lock, quality, presence and strength as read below.
         Dim value(3) As Integer
         If dllModule.Statistic(value) = True Then
-            resltWrapper.pStrength = value(3)
-            resltWrapper.pQuality = value(1)
-            resltWrapper.signallocked = value(0)
-            resltWrapper.signalpresent = value(2)
+            resultWrapper.pStrength = value(3)
+            resultWrapper.pQuality = value(1)
+            resultWrapper.signallocked = value(0)
+            resultWrapper.signalpresent = value(2)
         Else
             ' On a failed read, strength is forced so the displayed level becomes 0, the bar
             ' minimum, and the flags are cleared, so the check counts it as a failure.
-            resltWrapper.pStrength = 100000
-            resltWrapper.pQuality = 0
-            resltWrapper.signallocked = 0
-            resltWrapper.signalpresent = 0
+            resultWrapper.pStrength = 100000
+            resultWrapper.pQuality = 0
+            resultWrapper.signallocked = 0
+            resultWrapper.signalpresent = 0
         End If
     End Sub
 
     Private Sub BackgroundWorker2_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker2.RunWorkerCompleted
         ' The raw strength must stay within -100000..100000, or the bar's Value setter throws.
-        Label7.Text = -1 * resltWrapper.pStrength + 100000
-        ProgressBar1.Value = (-1 * resltWrapper.pStrength + 100000)
-        Label8.Text = resltWrapper.pQuality
-        ProgressBar2.Value = resltWrapper.pQuality
-        If resltWrapper.signallocked = 1 Then
+        Label7.Text = -1 * resultWrapper.pStrength + 100000
+        ProgressBar1.Value = (-1 * resultWrapper.pStrength + 100000)
+        Label8.Text = resultWrapper.pQuality
+        ProgressBar2.Value = resultWrapper.pQuality
+        If resultWrapper.signallocked = 1 Then
             Label13.Text = "Да"
         Else
             Label13.Text = "Нет"
         End If
-        If resltWrapper.signalpresent = 1 Then
+        If resultWrapper.signalpresent = 1 Then
             Label14.Text = "Да"
         Else
             Label14.Text = "Нет"
@@ -342,14 +342,14 @@ Public Class dvbtlogger
 
         ' Example: a raw strength of -5000 gives 105000, which is compared with the threshold
         ' (80000 by default).
-        Dim dBV As Integer = -1 * resltWrapper.pStrength + 100000
+        Dim dBV As Integer = -1 * resultWrapper.pStrength + 100000
         Dim frq As String
 
         If channel = 1 Then
             frq = NumericTextBox1.Text
-            If dBV < Convert.ToInt32(NumericTextBox4.Text) Or resltWrapper.signallocked = 0 Then
+            If dBV < Convert.ToInt32(NumericTextBox4.Text) Or resultWrapper.signallocked = 0 Then
 
-                logWriter.WriteLog("SIGNAL LOSS _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resltWrapper.pQuality.ToString & "%", True)
+                logWriter.WriteLog("SIGNAL LOSS _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resultWrapper.pQuality.ToString & "%", True)
                 ' The text "0" turns off counting and CSV rows; the check itself is still logged.
                 If NumericTextBox5.Text <> "0" Then
 
@@ -376,7 +376,7 @@ Public Class dvbtlogger
                 End If
 
             Else
-                logWriter.WriteLog("OK _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resltWrapper.pQuality.ToString & "%", True)
+                logWriter.WriteLog("OK _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resultWrapper.pQuality.ToString & "%", True)
                 If NumericTextBox5.Text <> "0" Then
                     If issignalloss1 = True Then
                         csvWriter.WriteCSV("OK " & frq)
@@ -394,9 +394,9 @@ Public Class dvbtlogger
             End If
         ElseIf channel = 2 Then
             frq = NumericTextBox6.Text
-            If dBV < Convert.ToInt32(NumericTextBox4.Text) Or resltWrapper.signallocked = 0 Then
+            If dBV < Convert.ToInt32(NumericTextBox4.Text) Or resultWrapper.signallocked = 0 Then
 
-                logWriter.WriteLog("SIGNAL LOSS _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resltWrapper.pQuality.ToString & "%", True)
+                logWriter.WriteLog("SIGNAL LOSS _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resultWrapper.pQuality.ToString & "%", True)
                 If NumericTextBox5.Text <> "0" Then
 
                     errcount2 = errcount2 - 1
@@ -417,7 +417,7 @@ Public Class dvbtlogger
                 End If
 
             Else
-                logWriter.WriteLog("OK _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resltWrapper.pQuality.ToString & "%", True)
+                logWriter.WriteLog("OK _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resultWrapper.pQuality.ToString & "%", True)
                 If NumericTextBox5.Text <> "0" Then
                     If issignalloss2 = True Then
                         csvWriter.WriteCSV("OK " & frq)
@@ -432,9 +432,9 @@ Public Class dvbtlogger
             End If
         ElseIf channel = 3 Then
             frq = NumericTextBox8.Text
-            If dBV < Convert.ToInt32(NumericTextBox4.Text) Or resltWrapper.signallocked = 0 Then
+            If dBV < Convert.ToInt32(NumericTextBox4.Text) Or resultWrapper.signallocked = 0 Then
 
-                logWriter.WriteLog("SIGNAL LOSS _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resltWrapper.pQuality.ToString & "%", True)
+                logWriter.WriteLog("SIGNAL LOSS _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resultWrapper.pQuality.ToString & "%", True)
                 If NumericTextBox5.Text <> "0" Then
 
                     errcount3 = errcount3 - 1
@@ -454,7 +454,7 @@ Public Class dvbtlogger
                 End If
 
             Else
-                logWriter.WriteLog("OK _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resltWrapper.pQuality.ToString & "%", True)
+                logWriter.WriteLog("OK _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resultWrapper.pQuality.ToString & "%", True)
                 If NumericTextBox5.Text <> "0" Then
                     If issignalloss3 = True Then
                         csvWriter.WriteCSV("OK " & frq)
@@ -470,9 +470,9 @@ Public Class dvbtlogger
 
         ElseIf channel = 4 Then
             frq = NumericTextBox10.Text
-            If dBV < Convert.ToInt32(NumericTextBox4.Text) Or resltWrapper.signallocked = 0 Then
+            If dBV < Convert.ToInt32(NumericTextBox4.Text) Or resultWrapper.signallocked = 0 Then
 
-                logWriter.WriteLog("SIGNAL LOSS _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resltWrapper.pQuality.ToString & "%", True)
+                logWriter.WriteLog("SIGNAL LOSS _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resultWrapper.pQuality.ToString & "%", True)
                 If NumericTextBox5.Text <> "0" Then
 
                     errcount4 = errcount4 - 1
@@ -492,7 +492,7 @@ Public Class dvbtlogger
                 End If
 
             Else
-                logWriter.WriteLog("OK _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resltWrapper.pQuality.ToString & "%", True)
+                logWriter.WriteLog("OK _" & channel.ToString & "_ " & frq & " kHz. Strength: " & dBV.ToString & ", Quality: " & resultWrapper.pQuality.ToString & "%", True)
                 If NumericTextBox5.Text <> "0" Then
                     If issignalloss4 = True Then
                         csvWriter.WriteCSV("OK " & frq)
