@@ -337,7 +337,7 @@ Public Class dvbtlogger
     ''' the next tick. The four branches differ only in which counter, flag and frequency box they
     ''' use.
     ''' </summary>
-    Private Sub timer2NG(ByVal nextChannel As SByte)
+    Private Sub checkChannel(ByVal nextChannel As SByte)
         Dim channel As SByte = tunedChannel
 
         ' Example: a raw strength of -5000 gives 105000, which is compared with the threshold
@@ -523,83 +523,83 @@ Public Class dvbtlogger
     Private Sub Timer2_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer2.Tick
         Select Case timer2next
             Case 1
-                timer2NG(1)
+                checkChannel(1)
 
             Case 3
                 If timer2next_temp = 0 Then
-                    timer2NG(1)
+                    checkChannel(1)
                     timer2next_temp = 1
                 Else
-                    timer2NG(2)
+                    checkChannel(2)
                     timer2next_temp = 0
                 End If
 
             Case 5
                 If timer2next_temp = 0 Then
-                    timer2NG(1)
+                    checkChannel(1)
                     timer2next_temp = 1
                 Else
-                    timer2NG(3)
+                    checkChannel(3)
                     timer2next_temp = 0
                 End If
 
             Case 9
                 If timer2next_temp = 0 Then
-                    timer2NG(1)
+                    checkChannel(1)
                     timer2next_temp = 1
                 Else
-                    timer2NG(4)
+                    checkChannel(4)
                     timer2next_temp = 0
                 End If
 
             Case 7
                 If timer2next_temp = 0 Then
-                    timer2NG(1)
+                    checkChannel(1)
                     timer2next_temp = 1
                 ElseIf timer2next_temp = 1 Then
-                    timer2NG(2)
+                    checkChannel(2)
                     timer2next_temp = 2
                 ElseIf timer2next_temp = 2 Then
-                    timer2NG(3)
+                    checkChannel(3)
                     timer2next_temp = 0
                 End If
 
             Case 11
                 If timer2next_temp = 0 Then
-                    timer2NG(1)
+                    checkChannel(1)
                     timer2next_temp = 1
                 ElseIf timer2next_temp = 1 Then
-                    timer2NG(2)
+                    checkChannel(2)
                     timer2next_temp = 2
                 ElseIf timer2next_temp = 2 Then
-                    timer2NG(4)
+                    checkChannel(4)
                     timer2next_temp = 0
                 End If
 
             Case 13
                 If timer2next_temp = 0 Then
-                    timer2NG(1)
+                    checkChannel(1)
                     timer2next_temp = 1
                 ElseIf timer2next_temp = 1 Then
-                    timer2NG(3)
+                    checkChannel(3)
                     timer2next_temp = 2
                 ElseIf timer2next_temp = 2 Then
-                    timer2NG(4)
+                    checkChannel(4)
                     timer2next_temp = 0
                 End If
 
             Case 15
                 If timer2next_temp = 0 Then
-                    timer2NG(1)
+                    checkChannel(1)
                     timer2next_temp = 1
                 ElseIf timer2next_temp = 1 Then
-                    timer2NG(2)
+                    checkChannel(2)
                     timer2next_temp = 2
                 ElseIf timer2next_temp = 2 Then
-                    timer2NG(3)
+                    checkChannel(3)
                     timer2next_temp = 3
                 ElseIf timer2next_temp = 3 Then
-                    timer2NG(4)
+                    checkChannel(4)
                     timer2next_temp = 0
                 End If
 
