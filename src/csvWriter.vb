@@ -48,14 +48,14 @@ Module csvWriter
             ' Port 0 lets the system pick any free local port.
             Using udpSender As UdpClient = New UdpClient(0)
                 format = "dd.MM.yyyy HH:mm:ss "
-                udpSender.Connect(dvbtlogger.TextBox3.Text, "514")
+                udpSender.Connect(dvbtlogger.TextBox3.Text, 514)
                 ' ASCII encoding turns non-ASCII characters into question marks.
                 sendbytes = Encoding.ASCII.GetBytes("[dvbtlogger] " & DateTime.Now.ToString(format) & dvbtlogger.TextBox1.Text & " " & strComments)
                 udpSender.Send(sendbytes, sendbytes.Length)
                 ' A value of "0" skips the second collector; otherwise the same client is redirected
                 ' to it.
                 If dvbtlogger.TextBox4.Text <> "0" Then
-                    udpSender.Connect(dvbtlogger.TextBox4.Text, "514")
+                    udpSender.Connect(dvbtlogger.TextBox4.Text, 514)
                     sendbytes = Encoding.ASCII.GetBytes("[dvbtlogger] " & DateTime.Now.ToString(format) & dvbtlogger.TextBox1.Text & " " & strComments)
                     udpSender.Send(sendbytes, sendbytes.Length)
                 End If
